@@ -22,6 +22,8 @@ Partial Class MainWindow
     Dim windowHeight As Double = 1080
 
     Dim FingersCount As Integer
+    ' Whether the finger is in the touching zone, so that each touch sends one press and one release.
+    Dim fingerDown As Boolean
 
     Private Declare Function SetCursorPos Lib "user32" (x As Integer, y As Integer) As Boolean
     Private Declare Function apimouse_event Lib "user32" Alias "mouse_event" (dwFlags As Integer, dx As Integer, dy As Integer, cButtons As Integer, dwExtraInfo As Integer) As Boolean
@@ -68,6 +70,41 @@ Partial Class MainWindow
 #End Region
 
 #Region "Runtime Functions"
+
+    ''' <summary>
+    ''' Runs on every rendered frame: moves the cursor to the frontmost finger, presses the left button
+    ''' while the finger touches, and draws a dot where the finger is.
+    ''' </summary>
+    Private Sub Update(sender As Object, e As EventArgs)
+        ' The dot shows the current frame only.
+        paintCanvas.Strokes.Clear()
+
+        Dim frame As Leap.Frame = leap.Frame()
+        FingersCount = frame.Fingers.Count
+        If FingersCount = 0 Then Return
+
+        Dim finger As Leap.Finger = frame.Fingers.Frontmost
+        Dim normalized As Leap.Vector = frame.InteractionBox.NormalizePoint(finger.StabilizedTipPosition, True)
+        ' The Leap's y axis points up, the screen's down.
+        tx = normalized.x * windowWidth
+        ty = windowHeight - normalized.y * windowHeight
+        x = CInt(tx)
+        y = CInt(ty)
+        SetCursorPos(x, y)
+
+        ' One press as the finger comes into the touching zone, one release as it leaves.
+        Dim touching As Boolean = finger.TouchZone = Global.Leap.Pointable.Zone.ZONE_TOUCHING
+        If touching AndAlso Not fingerDown Then
+            apimouse_event(MOUSEEVENTF_LEFTDOWN, x, y, 0, 0)
+        ElseIf Not touching AndAlso fingerDown Then
+            apimouse_event(MOUSEEVENTF_LEFTUP, x, y, 0, 0)
+        End If
+        fingerDown = touching
+
+        Dim windowPoint As Windows.Point = PointFromScreen(New Windows.Point(tx, ty))
+        touchPoint = New StylusPoint(windowPoint.X, windowPoint.Y)
+        paintCanvas.Strokes.Add(New System.Windows.Ink.Stroke(New StylusPointCollection({touchPoint}), touchIndicator))
+    End Sub
 
     Private Sub LensPosition(x As Double, y As Double)
         'Move Lens to current possition
